@@ -23,16 +23,17 @@ Partial Public Class MainWindow
     Public Rotate As Integer = 0
 
     Private Sub MainWindow_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        ' Bounds are saved only in the normal state, so a maximized close keeps the last normal
-        ' bounds for restoring.
+        ' Bounds are not saved when maximized, so a maximized close keeps the last normal bounds
+        ' for restoring. RestoreBounds are the normal bounds, also when minimized, where Left and
+        ' Top are off screen.
         If Me.WindowState = Windows.WindowState.Maximized Then
             My.Settings.MainWindow_IsMax = True
         Else
             My.Settings.MainWindow_IsMax = False
             ' The Loc setting is a Size used as a point: Width holds Left and Height holds Top.
             ' Loaded reads it back the same way.
-            My.Settings.MainWindow_Loc = New System.Drawing.Size(CInt(Me.Left), CInt(Me.Top))
-            My.Settings.MainWindow_Size = New System.Drawing.Size(CInt(Me.Width), CInt(Me.Height))
+            My.Settings.MainWindow_Loc = New System.Drawing.Size(CInt(Me.RestoreBounds.Left), CInt(Me.RestoreBounds.Top))
+            My.Settings.MainWindow_Size = New System.Drawing.Size(CInt(Me.RestoreBounds.Width), CInt(Me.RestoreBounds.Height))
         End If
         My.Settings.Save()
     End Sub
