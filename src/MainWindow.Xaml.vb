@@ -114,7 +114,6 @@ Partial Public Class MainWindow
         Dim ofd As New OpenFileDialog
         ofd.Filter = "Supported Images(*.bmp;*.gif;*.ico;*jpeg;*.jpg;*.png;*.tif;*.tiff)|*.bmp;*.gif;*.ico;*jpeg;*.jpg;*.png;*.tif;*.tiff|BMP Images(*.bmp)|*.bmp|GIF Images(*.gif)|*.gif|Icon Images(*.ico)|*.ico|JEPG Images(*.jpeg;*.jpg)|*.jpeg;*.jpg|PNG Images(*.png)|*.png|TIFF Images(*.tif;*.tiff)|*.tif;*.tiff|All Files(*.*)|*.*"
         If ofd.ShowDialog = True Then
-            FileName = ofd.FileName
             ' Zoom and rotation go back to defaults before the new picture is shown, but the
             ' mirror state stays.
             Zoom = 1
@@ -123,11 +122,19 @@ Partial Public Class MainWindow
             SetLayout()
 
             Dim bi As New BitmapImage
-            Dim fi As New IO.FileInfo(FileName)
+            Dim fi As New IO.FileInfo(ofd.FileName)
 
-            bi.BeginInit()
-            bi.UriSource = New Uri(FileName)
-            bi.EndInit()
+            Try
+                bi.BeginInit()
+                bi.UriSource = New Uri(ofd.FileName)
+                bi.EndInit()
+            Catch ex As System.Exception
+                ' FileName is set only once the file is read, so a file that can't be shown
+                ' leaves the current picture and its name in place.
+                MessageBox.Show(ex.Message, "Error loading image")
+                Exit Sub
+            End Try
+            FileName = ofd.FileName
             image.Height = bi.Height
             image.Width = bi.Width
             image.Source = bi
