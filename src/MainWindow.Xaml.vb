@@ -82,13 +82,13 @@ Partial Public Class MainWindow
                 ' Each argument replaces the previous one, so the last file is shown. An exception
                 ' ends the loop and shows one message.
                 For Each arg As String In My.Application.StartUpFileNames
-                    FileName = arg
                     Dim bi As New BitmapImage
-                    Dim fi As New IO.FileInfo(FileName)
+                    Dim fi As New IO.FileInfo(arg)
 
                     bi.BeginInit()
-                    bi.UriSource = New Uri(FileName)
+                    bi.UriSource = New Uri(fi.FullName)
                     bi.EndInit()
+                    FileName = fi.FullName
                     ' BitmapImage size is in device-independent units scaled by the file's DPI,
                     ' not in raw pixels.
                     image.Height = bi.Height
