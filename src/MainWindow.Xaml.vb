@@ -162,8 +162,13 @@ Partial Public Class MainWindow
             If Not target.EndsWith(".png", StringComparison.OrdinalIgnoreCase) Then
                 target = target + ".png"
             End If
-            img.Save(target, System.Drawing.Imaging.ImageFormat.Png)
-            img.Dispose()
+            Try
+                img.Save(target, System.Drawing.Imaging.ImageFormat.Png)
+            Catch ex As System.Exception
+                MessageBox.Show(ex.Message, "Error exporting image")
+            Finally
+                img.Dispose()
+            End Try
         End If
     End Sub
 
