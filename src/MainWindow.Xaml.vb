@@ -180,12 +180,22 @@ Partial Public Class MainWindow
             If Not target.EndsWith(".xps", StringComparison.OrdinalIgnoreCase) Then
                 target = target + ".xps"
             End If
-            Dim xdoc As New XpsDocument(target, FileAccess.ReadWrite)
-            Dim xps As XpsDocumentWriter = XpsDocument.CreateXpsDocumentWriter(xdoc)
-            xps.Write(image)
-            ' Closing the package writes the document out to the file.
-            xdoc.Close()
-            xps = Nothing
+            Try
+                ' The package would open an existing file and write into it, so it is replaced;
+                ' the save dialog has already asked.
+                File.Delete(target)
+                Dim xdoc As New XpsDocument(target, FileAccess.ReadWrite)
+                Dim xps As XpsDocumentWriter = XpsDocument.CreateXpsDocumentWriter(xdoc)
+                Try
+                    xps.Write(image)
+                Finally
+                    ' Closing the package writes the document out to the file.
+                    xdoc.Close()
+                End Try
+                xps = Nothing
+            Catch ex As System.Exception
+                MessageBox.Show(ex.Message, "Error exporting image")
+            End Try
         End If
     End Sub
 
