@@ -216,6 +216,7 @@ Partial Public Class MainWindow
         ' The copy comes from the file on disk, not from the transformed view.
         Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(FileName)
         My.Computer.Clipboard.SetImage(img)
+        img.Dispose()
     End Sub
 
     ''' <summary>
