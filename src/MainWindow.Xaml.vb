@@ -172,7 +172,7 @@ Partial Public Class MainWindow
         End If
     End Sub
 
-    Private Sub ExportXPSMenuItem_Click1(sender As Object, e As System.Windows.RoutedEventArgs) Handles ExportXPSMenuItem.Click
+    Private Sub ExportXPSMenuItem_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles ExportXPSMenuItem.Click
         Dim sfd As New SaveFileDialog
         sfd.Filter = "XPS Document(*.xps)|*.xps"
         If sfd.ShowDialog = True Then
