@@ -212,7 +212,7 @@ Partial Public Class MainWindow
         Me.Close()
     End Sub
 
-    Private Sub CopyMenuItem_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles CopyButton.Click
+    Private Sub CopyButton_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles CopyButton.Click
         ' The copy comes from the file on disk, not from the transformed view.
         Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(FileName)
         My.Computer.Clipboard.SetImage(img)
