@@ -192,7 +192,6 @@ Partial Public Class MainWindow
                     ' Closing the package writes the document out to the file.
                     xdoc.Close()
                 End Try
-                xps = Nothing
             Catch ex As System.Exception
                 MessageBox.Show(ex.Message, "Error exporting image")
             End Try
